@@ -343,6 +343,9 @@ Module mod_main
 
         Dim tab As New Tab
 
+        ' Lines may end in CRLF, LF or CR (a TextBox under Mono gives LF); all become CRLF.
+        text = Replace(Replace(Replace(text, vbCrLf, vbLf), vbCr, vbLf), vbLf, vbCrLf)
+
         'Tabparts in String arrayp packen
         Dim allTheParts() As String = Split(text, vbCrLf & vbCrLf)
         For h As Integer = 0 To UBound(allTheParts)
@@ -753,6 +756,8 @@ Module mod_main
     ''' </summary>
     Sub preparePrinting(ByVal tab As Tab)
         mainTab = tab
+        ' Four beats of the tab make a quarter, so 16 beats a bar give 4/4.
+        mainTab.Time = New Time(tab.NrOfBeatsPerBar \ 4, 4)
         printFrom = 0
         printSite = 1
     End Sub

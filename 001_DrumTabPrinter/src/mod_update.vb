@@ -61,7 +61,8 @@ Module mod_update
         str = str & My.Application.Info.AssemblyName & ".exe"
         My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\" & "update.txt", str, False, System.Text.Encoding.ASCII)
         'Rune the Updater
-        Process.Start(My.Application.Info.DirectoryPath & "\Updater.exe")
+        ' Path.Combine: Mono takes the folder of "dir\Updater.exe" for the started program's base.
+        Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "Updater.exe"))
         End
     End Sub
     Function newerVersion(ByVal version As String) As Boolean

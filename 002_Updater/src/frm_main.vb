@@ -55,7 +55,7 @@ Public Class frm_main
         Dim current_text As String = Date.Now().ToString()
 
         'nacteni info pro spusteni apka:
-        Dim fo As String = update_array(UBound(update_array) - 1).Trim() & "\" & update_array(UBound(update_array)).Trim()
+        Dim fo As String = IO.Path.Combine(update_array(UBound(update_array) - 1).Trim(), update_array(UBound(update_array)).Trim())
 
         'pokud neexistuje slozka updatenotes, udelam ji
         My.Computer.FileSystem.CreateDirectory(My.Application.Info.DirectoryPath & "\UpdateNotes")
@@ -157,7 +157,7 @@ Public Class frm_main
                             'format: $command, $file
                             Dim dirfile As String = commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1))
                             status("Removing file: " & dirfile, l2)
-                            My.Computer.FileSystem.DeleteFile(dirfile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                            FileIO.FileSystem.DeleteFile(dirfile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
                         Case "renamefile"
                             'format: $command, $file1, $file2
@@ -245,6 +245,7 @@ Public Class frm_main
         End Try
 
         updateCompleted = True
+        tim_close.Start()
 
         'spustim novou verzi aplikace
         Process.Start(fo)
@@ -255,6 +256,10 @@ Public Class frm_main
         'close program if option is selected
         If cb_close.Checked = True Then Me.Close()
 
+    End Sub
+
+    Private Sub cmd_close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd_close.Click
+        Me.Close()
     End Sub
 
     Private Sub wb_main_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles wb_main.DocumentCompleted

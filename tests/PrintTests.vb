@@ -63,25 +63,48 @@ Public Class PrintTests
         Return dark
     End Function
 
+    ''' <summary>
+    ''' Once a window other than form opens that act accepts, hands it to act.
+    ''' </summary>
+    Private Shared Sub WhenDialogOpens(ByVal form As frm_main, ByVal act As Func(Of Form, Boolean))
+        Dim watch As New Timer()
+        watch.Interval = 300
+        AddHandler watch.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms
+                                       If open IsNot form AndAlso act(open) Then
+                                           watch.Stop()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        watch.Start()
+    End Sub
+
     <Fact>
-    Public Sub Preview_DrawsTwoPagesOfStavesAndNotesAndStartsOverAfterwards()
+    Public Sub Preview_ClickShowsTwoPagesOfStavesAndNotesAndPrintStillPrintsAfterwards()
         Dim form As frm_main = MainForm()
-        ' The steps of cmd_preview_Click before its dialog renders the pages.
-        preparePrinting(refineTab(readTab(LongTab)))
+        form.txt_tab.Text = LongTab
+        Dim printer As Printing.PrintController = form.pdoc_main.PrintController
+        WhenDialogOpens(form, Function(open)
+                                  If Not TypeOf open Is PrintPreviewDialog Then Return False
+                                  open.Close()
+                                  Return True
+                              End Function)
 
-        Dim pages() As Bitmap = RenderPages(form)
+        form.cmd_preview.PerformClick()
 
-        Assert.Equal(2, pages.Length)
+        Assert.Same(printer, form.pdoc_main.PrintController)
         Assert.Equal(0, printFrom)
         Assert.Equal(1, printSite)
+        ' The pages of the tab the click prepared, rendered again as Print in the preview does.
+        Dim pages() As Bitmap = RenderPages(form)
+        Assert.Equal(2, pages.Length)
         ' Nine lines of four bars with five staff lines each on the first page, three on the second.
         Dim staff As List(Of Integer) = StaffRows(pages(0))
         Assert.Equal(45, staff.Count)
         Assert.Equal(15, StaffRows(pages(1)).Count)
         ' Above the first staff stand hi-hat heads, stems and beams; a page of empty staves has none.
         Assert.True(DarkPixels(pages(0), staff(0) - 30, staff(0) - 1) > 500)
-        ' Rendering again, as Print in the preview window does, gives the same pages.
-        Assert.Equal(2, RenderPages(form).Length)
     End Sub
 
     <Fact>
@@ -90,19 +113,11 @@ Public Class PrintTests
         form.txt_tab.Text = LongTab
         Dim controller As New Printing.PreviewPrintController()
         form.pdoc_main.PrintController = controller
-        ' Clicks OK in the print dialog once it is open.
-        Dim accept As New Timer()
-        accept.Interval = 300
-        AddHandler accept.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms
-                                        If open IsNot form AndAlso open.AcceptButton IsNot Nothing Then
-                                            accept.Stop()
-                                            open.AcceptButton.PerformClick()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        accept.Start()
+        WhenDialogOpens(form, Function(open)
+                                  If open.AcceptButton Is Nothing Then Return False
+                                  open.AcceptButton.PerformClick()
+                                  Return True
+                              End Function)
 
         form.cmd_convert.PerformClick()
 

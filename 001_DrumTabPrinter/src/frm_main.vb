@@ -59,7 +59,10 @@ Partial Public Class frm_main
         preparePrinting(myTab)
 
         ' 4. print
+        ' Mono's preview leaves its own PrintController on pdoc_main; Print needs the one it had.
+        Dim printController As Printing.PrintController = pdoc_main.PrintController
         ppd_main.ShowDialog()
+        pdoc_main.PrintController = printController
         ' ------------------------------------------------------------------------------
 
     End Sub

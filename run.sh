@@ -1,17 +1,15 @@
 #!/usr/bin/env bash
 # bash run.sh test   builds both programs and runs all tests
 # bash run.sh start  builds both programs and starts Drum Tab Printer
-# Either way it first starts what the programs need on this machine, unless it runs already:
-# an X display (Xvfb :99 when DISPLAY is unset), cupsd with the PDF printer, and the stub update
-# server on 127.0.0.1:8765. The Mono settings it exports are inherited by Updater.exe.
+# Either way it first starts what the programs need on this machine, unless it runs already: an
+# X display (xvfb-run on a free display when DISPLAY is unset), cupsd with the PDF printer, and
+# the stub update server on 127.0.0.1:8765. The Mono settings it exports reach Updater.exe too.
 set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit XMODIFIERS=@im=none
 
 if [ -z "$DISPLAY" ]; then
-  Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &
-  export DISPLAY=:99
-  sleep 2
+  exec xvfb-run -a -s "-screen 0 1024x768x24" bash "$0" "$@"
 fi
 if ! lpstat -d 2>/dev/null | grep -q PDF; then
   pgrep -x cupsd >/dev/null || cupsd

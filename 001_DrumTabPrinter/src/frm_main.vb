@@ -103,6 +103,7 @@ Partial Public Class frm_main
         Dim lineStart As Integer = left + 3 * linedis
         Dim barWidth As Integer = (e.MarginBounds.Right - lineStart) \ 4
         Dim notewidth As Integer = barWidth \ (mainTab.NrOfBeatsPerBar + 2)
+
         If printSite = 1 Then
             drawText(g, mainTab.Song, lbl_title.Font, middle, acty, 0.5)
             acty += lbl_title.Font.GetHeight(g)

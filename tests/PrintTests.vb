@@ -44,11 +44,7 @@ Public Class PrintTests
     Private Shared Function StaffRows(ByVal page As Bitmap) As List(Of Integer)
         Dim rows As New List(Of Integer)
         For y As Integer = 0 To page.Height - 1
-            Dim dark As Integer = 0
-            For x As Integer = 0 To page.Width - 1
-                If page.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
-            Next
-            If dark > page.Width \ 2 Then rows.Add(y)
+            If DarkPixels(page, y, y) > page.Width \ 2 Then rows.Add(y)
         Next
         Return rows
     End Function

@@ -22,6 +22,10 @@ Public Class UpdaterTests
     ''' </summary>
     Private Shared Sub RunUpdater(ByVal folder As String, ByVal versionLines As String)
         IO.File.WriteAllText(Path.Combine(folder, "update.txt"), versionLines & vbCrLf & "22 22 716 467" & vbCrLf & folder & vbCrLf & "restart.sh")
+        RunUpdater(folder)
+    End Sub
+
+    Private Shared Sub RunUpdater(ByVal folder As String)
         Dim start As New ProcessStartInfo("mono", """" & Path.Combine(folder, "Updater.exe") & """")
         start.UseShellExecute = False
         start.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -74,12 +78,9 @@ Public Class UpdaterTests
     Public Sub Updater_EndsWithoutChangesWhenUpdateTxtIsTooShort()
         Dim folder As String = NewProgramFolder()
         IO.File.WriteAllText(Path.Combine(folder, "update.txt"), "22 22 716 467" & vbCrLf & folder & vbCrLf & "restart.sh")
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(folder, "Updater.exe") & """")
-        start.UseShellExecute = False
 
-        Dim updater As Process = Process.Start(start)
+        RunUpdater(folder)
 
-        Assert.True(updater.WaitForExit(60000))
         Assert.True(IO.File.Exists(Path.Combine(folder, "update.txt")))
         Assert.False(Directory.Exists(Path.Combine(folder, "UpdateLogs")))
         Assert.False(IO.File.Exists(Path.Combine(folder, "restarted")))

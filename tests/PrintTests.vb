@@ -60,13 +60,13 @@ Public Class PrintTests
     End Function
 
     ''' <summary>
-    ''' Once a window other than form opens that act accepts, hands it to act.
+    ''' Hands act each window other than form, newest first, until act accepts one.
     ''' </summary>
     Private Shared Sub WhenDialogOpens(ByVal form As frm_main, ByVal act As Func(Of Form, Boolean))
         Dim watch As New Timer()
         watch.Interval = 300
         AddHandler watch.Tick, Sub()
-                                   For Each open As Form In Application.OpenForms
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().Reverse()
                                        If open IsNot form AndAlso act(open) Then
                                            watch.Stop()
                                            Exit For
@@ -104,11 +104,11 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub Print_ClickShowsThePrintDialogThenPrintsThePages()
+    Public Sub Print_ClickShowsThePrintDialogThenPrintsThePagesAndAPreviewAfterwardsPrintsNothing()
         Dim form As frm_main = MainForm()
         form.txt_tab.Text = LongTab
-        Dim controller As New Printing.PreviewPrintController()
-        form.pdoc_main.PrintController = controller
+        Dim printer As New Printing.PreviewPrintController()
+        form.pdoc_main.PrintController = printer
         WhenDialogOpens(form, Function(open)
                                   If open.AcceptButton Is Nothing Then Return False
                                   open.AcceptButton.PerformClick()
@@ -117,6 +117,14 @@ Public Class PrintTests
 
         form.cmd_convert.PerformClick()
 
-        Assert.Equal(2, Pages(controller).Length)
+        Dim printed() As Printing.PreviewPageInfo = printer.GetPreviewPageInfo()
+        Assert.Equal(2, printed.Length)
+        ' Closes what opens, Mono's printing status and any error too, until the preview has opened.
+        WhenDialogOpens(form, Function(open)
+                                  open.Close()
+                                  Return TypeOf open Is PrintPreviewDialog
+                              End Function)
+        form.cmd_preview.PerformClick()
+        Assert.Equal(printed, printer.GetPreviewPageInfo())
     End Sub
 End Class

@@ -60,7 +60,10 @@ Partial Public Class frm_main
 
         ' 4. print
         ' Mono's preview leaves its own PrintController on pdoc_main; Print needs the one it had.
+        ' Mono's preview prints to the printer through a controller that the print dialog wrapped,
+        ' so it gets a plain one to put its preview controller in its place.
         Dim printController As Printing.PrintController = pdoc_main.PrintController
+        pdoc_main.PrintController = New Printing.StandardPrintController()
         ppd_main.ShowDialog()
         pdoc_main.PrintController = printController
         ' ------------------------------------------------------------------------------

@@ -9,4 +9,18 @@ Public Class StartTests
         Assert.Equal(21, UBound(musicLineChars))
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is frm_update)
     End Sub
+
+    <Fact>
+    Public Sub CtrlA_SelectsTheWholeTabAndKeepsTheKeyFromTheTextBox()
+        Dim form As frm_main = MainForm()
+        form.txt_tab.Text = "Song: A" & vbLf & "H |x-x-|"
+        form.txt_tab.Select(3, 0)
+        Dim key As New KeyEventArgs(Keys.Control Or Keys.A)
+
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.txt_tab, {key})
+
+        Assert.Equal(form.txt_tab.Text, form.txt_tab.SelectedText)
+        ' Mono's text box would select all once more, which collapses the selection.
+        Assert.True(key.SuppressKeyPress)
+    End Sub
 End Class

@@ -20,6 +20,7 @@ Partial Public Class frm_main
         If e.Control Then
             If e.KeyCode = Keys.A Then
                 txt_tab.SelectAll()
+                e.SuppressKeyPress = True
             End If
         End If
     End Sub

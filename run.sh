@@ -8,8 +8,10 @@ set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all MONO_BROWSER_ENGINE=webkit XMODIFIERS=@im=none
 
+# -noreset: an X server resets when its last client leaves, and a program that connects while it
+# resets (the Updater, or DrumTabPrinter started again by it) finds no display.
 if [ -z "$DISPLAY" ]; then
-  exec xvfb-run -a -s "-screen 0 1024x768x24" bash "$0" "$@"
+  exec xvfb-run -a -s "-screen 0 1024x768x24 -noreset" bash "$0" "$@"
 fi
 if ! lpstat -d 2>/dev/null | grep -q PDF; then
   pgrep -x cupsd >/dev/null || cupsd

@@ -47,11 +47,10 @@ Public Class UpdaterTests
         RunUpdater(folder, "1.0.1 " & StubServer & "todo_1-0-1.txt " & StubServer & "notes_1-0-1.txt")
 
         Dim commands() As String = LogLines(folder)
-        Assert.Equal(13, commands.Length)
+        Assert.Equal(11, commands.Length)
         Assert.All(commands, Sub(line) Assert.EndsWith(" - OK", line))
         Assert.Equal("Drum Tab Printer 1.0.1" & vbCrLf & "Paste a drum tab, then click Preview or Print.", IO.File.ReadAllText(Path.Combine(folder, "update_1-0-1", "readme.txt")))
         Assert.Equal(IO.File.ReadAllText(Path.Combine(folder, "update_1-0-1", "readme.txt")), IO.File.ReadAllText(Path.Combine(folder, "changes_1-0-1.txt")))
-        Assert.True(IO.File.Exists(Path.Combine(folder, "update_1-0-1", "postinstall")))
         Assert.False(Directory.Exists(Path.Combine(folder, "update_1-0-1", "old")))
         Assert.False(Directory.Exists(Path.Combine(folder, "update_backup")))
         Assert.StartsWith("- Repeat counts", IO.File.ReadAllText(Path.Combine(folder, "UpdateNotes", "notes_1-0-1.txt")))
@@ -64,12 +63,21 @@ Public Class UpdaterTests
     Public Sub Updater_ReplacesApppathLogsAFailedCommandAndGoesOn()
         Dim folder As String = NewProgramFolder()
         Dim todo As String = Path.Combine(folder, "todo.txt")
-        IO.File.WriteAllText(todo, String.Join(vbCrLf, {"createdir,apppath\made", "deletefile,apppath\missing.txt", "frobnicate,apppath\made", "createdir,apppath\made\after"}))
+        Dim outside As String = Path.Combine(Path.GetTempPath(), "outside_" & Guid.NewGuid().ToString("N") & ".txt")
+        IO.File.WriteAllText(outside, "kept")
+        IO.File.WriteAllText(todo, String.Join(vbCrLf, {"createdir,apppath\made", "deletefile,apppath\missing.txt", "frobnicate,apppath\made",
+                                                        "deletefile," & outside, "run,/bin/true", "copyfile,apppath\restart.sh,apppath\made\restart.sh",
+                                                        "run,apppath\made\restart.sh", "createdir,apppath\made\after"}))
 
         RunUpdater(folder, "1.0.2 file://" & todo & " file://" & todo)
 
+        ' Paths outside the program's folder are refused.
         Assert.Equal({"Command: createdir,apppath\made - OK", "Command: deletefile,apppath\missing.txt - ERROR!!!",
-                      "Command: frobnicate,apppath\made - OK", "Command: createdir,apppath\made\after - OK"}, LogLines(folder))
+                      "Command: frobnicate,apppath\made - OK", "Command: deletefile," & outside & " - ERROR!!!", "Command: run,/bin/true - ERROR!!!",
+                      "Command: copyfile,apppath\restart.sh,apppath\made\restart.sh - OK", "Command: run,apppath\made\restart.sh - OK",
+                      "Command: createdir,apppath\made\after - OK"}, LogLines(folder))
+        Assert.True(IO.File.Exists(outside))
+        Assert.True(IO.File.Exists(Path.Combine(folder, "made", "restarted")))
         Assert.True(Directory.Exists(Path.Combine(folder, "made", "after")))
         Assert.True(IO.File.Exists(Path.Combine(folder, "restarted")))
     End Sub

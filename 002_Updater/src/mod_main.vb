@@ -11,5 +11,18 @@ Module mod_main
         My.Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' Returns path, a todo command's path with apppath replaced, when it lies inside folder, the
+    ''' program's folder; a backslash counts as a separator, as it does for the file calls. A path
+    ''' outside it throws, so the command fails and nothing outside the folder is changed or run.
+    ''' </summary>
+    Public Function inFolder(ByVal path As String, ByVal folder As String) As String
+        Dim full As String = IO.Path.GetFullPath(path.Replace("\", IO.Path.DirectorySeparatorChar))
+        If Not full.StartsWith(IO.Path.GetFullPath(folder).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.Ordinal) Then
+            Throw New UnauthorizedAccessException(path & " lies outside " & folder)
+        End If
+        Return path
+    End Function
+
 
 End Module

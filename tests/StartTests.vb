@@ -11,6 +11,24 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Ini_FindsAKeyWithSpacesAroundTheEqualsSignAndInitStartsWithoutAnUpdateUrl()
+        Dim form As frm_main = MainForm()
+        Dim ini As String = Path.Combine(Path.GetTempPath(), "drumtabprinter_spaces.ini")
+        File.WriteAllText(ini, "[update]" & vbCrLf & "url = " & StubServer & "updates.txt" & vbCrLf)
+        Assert.Equal(StubServer & "updates.txt", getIniValue(readIni(ini), "update", "url"))
+
+        File.WriteAllText(ini, "[update]" & vbCrLf)
+        Dim started As String = iniPath
+        iniPath = ini
+        Try
+            init()
+        Finally
+            iniPath = started
+        End Try
+        Assert.Equal("Drum Tab Printer 1.0.0", form.Text)
+    End Sub
+
+    <Fact>
     Public Sub CtrlA_SelectsTheWholeTabAndKeepsTheKeyFromTheTextBox()
         Dim form As frm_main = MainForm()
         form.txt_tab.Text = "Song: A" & vbLf & "H |x-x-|"

@@ -2,10 +2,11 @@ Public Class UpdaterTests
     ''' <summary>
     ''' A new folder that stands for the program's folder: Updater.exe with its libraries, a
     ''' restart.sh in place of the program that the Updater starts again (it leaves a file
-    ''' "restarted"), and the option to close when the update completes.
+    ''' "restarted"), and the option to close when the update completes. Its name holds a letter
+    ''' that ASCII lacks.
     ''' </summary>
     Private Shared Function NewProgramFolder() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "updater_test_" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "updater_test_ü_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(folder, "UpdateNotes"))
         Dim here As String = Path.GetDirectoryName(GetType(UpdaterTests).Assembly.Location)
         For Each file As String In Directory.GetFiles(here, "*.dll").Concat(Directory.GetFiles(here, "Updater.exe*"))

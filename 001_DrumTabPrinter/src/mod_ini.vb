@@ -16,7 +16,7 @@ Friend Module mod_ini
 
     ''' <summary>
     ''' Sections are stored only when the next header appears and once after the loop, so a file
-    ''' without headers yields one section named "".
+    ''' without headers, or the keys before the first header, yield a section named "".
     ''' </summary>
     Public Function readIni(ByVal file As String) As Ini
         Dim res As New Ini()
@@ -38,7 +38,7 @@ Friend Module mod_ini
         For i = 0 To UBound(data)
             line = data(i).Trim()
             If line.StartsWith("[") And line.EndsWith("]") Then
-                If section <> "" Then
+                If section <> "" Or UBound(l_parameters) >= 0 Then
                     ReDim Preserve sections(UBound(sections) + 1)
                     sections(UBound(sections)) = New Section()
                     sections(UBound(sections)).Parameters = l_parameters
@@ -51,9 +51,9 @@ Friend Module mod_ini
             Else
                 sline = Split(line, "=")
                 ' Only lines with exactly one "=" are kept, so "a=b=c" and lines without "=" are
-                ' dropped. Names keep their spaces.
+                ' dropped. Spaces around a name are trimmed.
                 If UBound(sline) = 1 Then
-                    parName = sline(0)
+                    parName = sline(0).Trim()
                     parValue = sline(1)
                     ReDim Preserve l_parameters(UBound(l_parameters) + 1)
                     l_parameters(UBound(l_parameters)) = New Parameter()

@@ -182,7 +182,7 @@ Module mod_main
 
         frm_main.Text = "Drum Tab Printer " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
 
-        updateUrl = getIniValue(inidata, "update", "url").ToLower.Trim
+        updateUrl = getIniValue(inidata, "update", "url")?.ToLower.Trim
         ' AndAlso skips the update check when no network is available.
         If updateUrl IsNot Nothing And My.Computer.Network.IsAvailable AndAlso updatesAvaible(updateUrl) Then
             updateMessage()

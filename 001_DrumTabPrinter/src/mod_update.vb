@@ -21,6 +21,8 @@ Module mod_update
         For i = 0 To UBound(strSplitLine)
             Dim tmp() As String = Split(strSplitLine(i), " ")
             Dim tmpVer() As String = Split(tmp(0), ".")
+            'A blank line or an error page holds no version
+            If Not IsNumeric(tmpVer(0)) Then Continue For
             'If it is a newer version
             If CDbl(tmpVer(0)) > My.Application.Info.Version.Major Then
                 Return True
@@ -59,7 +61,7 @@ Module mod_update
         str = str & frm_main.Top & " " & frm_main.Left & " " & frm_main.Width & " " & frm_main.Height & vbNewLine
         str = str & My.Application.Info.DirectoryPath & vbNewLine
         str = str & My.Application.Info.AssemblyName & ".exe"
-        My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\" & "update.txt", str, False, System.Text.Encoding.ASCII)
+        My.Computer.FileSystem.WriteAllText(My.Application.Info.DirectoryPath & "\" & "update.txt", str, False, System.Text.Encoding.UTF8)
         'Rune the Updater
         ' Path.Combine: Mono takes the folder of "dir\Updater.exe" for the started program's base.
         Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "Updater.exe"))
@@ -67,6 +69,8 @@ Module mod_update
     End Sub
     Function newerVersion(ByVal version As String) As Boolean
         Dim tmpVer() As String = Split(version, ".")
+        'A blank line holds no version
+        If Not IsNumeric(tmpVer(0)) Then Return False
         'If it is a newer version
         If CDbl(tmpVer(0)) > My.Application.Info.Version.Major Then
             Return True

@@ -32,7 +32,7 @@ Public Class frm_main
         Dim notes, notes_app() As String
 
         Try
-            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.ASCII)
+            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.UTF8)
         Catch ex As Exception
             'error reading file -> close program
             End
@@ -273,7 +273,7 @@ Public Class frm_main
         'vycentrovani okna
         Dim update_content As String = ""
         Try
-            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.ASCII)
+            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.UTF8)
         Catch ex As Exception
             'error reading file -> close program
             End

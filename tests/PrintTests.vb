@@ -104,6 +104,15 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub Preview_DrawsABlockNarrowerThanTheLastBlock()
+        Dim form As frm_main = MainForm()
+        preparePrinting(refineTab(readTab("H |x-x-x-x-|--------|" & vbLf & "S |----o---|--------|" & vbLf & vbLf &
+                                          "H |x-x-x-x-x-x-x-x-|x-x-x-x-x-x-x-x-|" & vbLf & "S |----o-------o---|----o-------o---|")))
+
+        Assert.Single(RenderPages(form))
+    End Sub
+
+    <Fact>
     Public Sub Print_ClickShowsThePrintDialogThenPrintsThePagesAndAPreviewAfterwardsPrintsNothing()
         Dim form As frm_main = MainForm()
         form.txt_tab.Text = LongTab

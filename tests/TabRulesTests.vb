@@ -11,7 +11,7 @@ Public Class TabRulesTests
     Public Sub ReadTab_ReadsHeaderFieldsByTheirNamesAndSkipsValuesWithAColon()
         MainForm()
         Dim tab As Tab = readTab("TITLE: Song A" & vbCrLf & " band : Band B" & vbCrLf & "Album: C" & vbCrLf &
-                                 "Percussionist: D" & vbCrLf & "speed: 96" & vbCrLf & "Remark: E" & vbCrLf &
+                                 "Percussionist: D" & vbCrLf & "speed: 96 bpm" & vbCrLf & "Time: 4/4" & vbCrLf & "Remark: E" & vbCrLf &
                                  "Tabber: F" & vbCrLf & "Website: http://example.org" & vbCrLf & "Homepage: G")
         Assert.Equal("Song A", tab.Song)
         Assert.Equal("Band B", tab.Artist)
@@ -56,6 +56,22 @@ Public Class TabRulesTests
         Assert.Equal(12, getTimes("12x"))
         Assert.Equal(3, getTimes("times 3"))
         Assert.Equal(1, getTimes("21x"))
+        ' A mark over the fifth bar of a line of five.
+        tab = readTab(String.Join(vbCrLf, {"  |                |                |                |                |----------------4x|",
+                                           "H |x-x-x-x-x-x-x-x-|x-x-x-x-x-x-x-x-|x-x-x-x-x-x-x-x-|x-x-x-x-x-x-x-x-|x-x-x-x-x-x-x-x-|"}))
+        Assert.Equal(5, tab.Bars.Length)
+        Assert.Equal(4, tab.repetitions(0).fromBar)
+        Assert.Equal(4, tab.repetitions(0).toBar)
+        Assert.Equal(4, tab.repetitions(0).times)
+    End Sub
+
+    <Fact>
+    Public Sub ReadTab_FillsTheBeatsOfTheFirstBarsWidthFromAWiderLine()
+        MainForm()
+        Dim tab As Tab = readTab("H |x-x-x-x-x-x-x-x-|" & vbCrLf & "B |o---------------o-|")
+        Assert.Equal(16, tab.NrOfBeatsPerBar)
+        Assert.Equal(17, tab.Bars(0).Beats.Length)
+        Assert.Equal("o"c, tab.Bars(0).Beats(16).Notes(0).Type)
     End Sub
 
     <Fact>
@@ -80,5 +96,28 @@ Public Class TabRulesTests
         Assert.Equal({2.0}, getPauses(8))
         Assert.Equal({4 / 3}, getPauses(12))
         Assert.Equal({8 / 3, 16.0}, getPauses(7))
+        ' With 12 beats a bar a group of four leaves a quarter of a beat that no rest fits.
+        preparePrinting(readTab("H |x-x-x-x-x-x-|x-x-x-x-----|"))
+        Dim rests As Threading.Tasks.Task(Of Double()) = Threading.Tasks.Task.Run(Function() getPauses(4))
+        Assert.True(rests.Wait(5000), "getPauses does not return")
+        Assert.Equal({4.0, 16.0}, rests.Result)
+    End Sub
+
+    <Fact>
+    Public Sub DoDot_DrawsTheSecondFloorTomAndTheTambourineOnTheStaff()
+        MainForm()
+        Dim beat As Beat = readTab("B |o---------------|" & vbCrLf & "F2|o---------------|" & vbCrLf & "tb|x---------------|").Bars(0).Beats(0)
+        Dim page As New Bitmap(40, 200)
+        Using g As Graphics = Graphics.FromImage(page)
+            g.Clear(Color.White)
+            doDot(g, beat, 0, 10, 50, 10, 6)
+        End Using
+        ' The staff runs from y 50 to 90: the bass at 85, the second floor tom at 80, the tambourine at 55.
+        Dim darkRows As List(Of Integer) = Enumerable.Range(0, 200).Where(Function(y) page.GetPixel(8, y).GetBrightness() < 0.5).ToList()
+        Assert.Contains(55, darkRows)
+        Assert.Contains(80, darkRows)
+        Assert.Contains(85, darkRows)
+        Assert.All(darkRows, Sub(y) Assert.InRange(y, 50, 90))
+        Assert.Equal(25.0, getLowPoint(readTab("F2|o---------------|").Bars(0).Beats(0), 10))
     End Sub
 End Class

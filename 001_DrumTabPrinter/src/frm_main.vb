@@ -184,7 +184,7 @@ Partial Public Class frm_main
             k += 1
         End While
 
-        For q As Integer = 0 To mainTab.NrOfBeatsPerBar - 1
+        For q As Integer = 0 To Math.Min(mainTab.NrOfBeatsPerBar, UBound(bar.Beats)) - 1
             If isNotEmpty(bar.Beats(q)) Then
                 Dim actX As Integer = barStart + notewidth \ 2 + q * notewidth
                 Dim stemX As Integer = actX + notewidth + linedis \ 2

@@ -426,10 +426,11 @@ Module mod_main
 
                             For p As Integer = 1 To nrOfBars
                                 Dim singleBeats() As Char = allTheBeats(p).ToCharArray()
-                                For q As Integer = 0 To UBound(singleBeats)
+                                For q As Integer = 0 To Math.Min(UBound(singleBeats), UBound(emptyBars(p).Beats))
                                     ' Every character, "-" included, becomes a note, so each beat
                                     ' holds one note per drum line in line order. sameBeat depends
-                                    ' on that order.
+                                    ' on that order. Characters past the bar's last beat, on a line
+                                    ' wider than the block's first bar, have no beat to go to.
                                     emptyBars(p).Beats(q).addNote(drum, singleBeats(q), False, Volume.Normal)
                                 Next
                             Next
@@ -488,10 +489,10 @@ Module mod_main
                                 tab.Album = content
                             Case "drummer", "percussionist"
                                 tab.Drummer = content
-                            ' CInt throws InvalidCastException on text that is not a number, such
-                            ' as "120 bpm".
-                            Case "tempo", "pace", "rate", "speed", "time", "tissue"
-                                tab.Tempo = CInt(content)
+                            ' Val reads the number at the start, so "120 bpm" gives 120. "Time" is
+                            ' the time signature, such as "4/4", and is not read.
+                            Case "tempo", "pace", "rate", "speed", "tissue"
+                                tab.Tempo = Val(content)
                             Case "comment", "annotation", "remark", "note", "memo", "explanation", "description"
                                 tab.Comment = content
                             Case "tabber"
@@ -609,10 +610,10 @@ Module mod_main
 
     Function getRep(ByVal start As Integer, ByVal ending As Integer) As Repetition
         Dim rep As New Repetition
-        ' Columns are mapped to bar slots with edges at 8, 24, 40 and 56, 16 apart, so a mark
-        ' counts toward the nearest multiple of 16 and one line covers at most four bars. toBar is
-        ' an end count, not an index: start 2 and ending 34 give 0 and 2, which readTab turns into
-        ' bars 0 to 1. Beyond those limits the result is Nothing.
+        ' Columns are mapped to bar slots with edges at 8, 24, 40, 56 and on, 16 apart, so a mark
+        ' counts toward the nearest multiple of 16. toBar is an end count, not an index: start 2
+        ' and ending 34 give 0 and 2, which readTab turns into bars 0 to 1. A mark that ends at
+        ' column 8 or before gives Nothing.
         If start < 8 Then
             rep.fromBar = 0
         ElseIf start < 24 Then
@@ -622,11 +623,11 @@ Module mod_main
         ElseIf start < 56 Then
             rep.fromBar = 3
         Else
-            Return Nothing
+            rep.fromBar = (start + 8) \ 16
         End If
 
         If ending > 56 Then
-            rep.toBar = 4
+            rep.toBar = (ending + 7) \ 16
         ElseIf ending > 40 Then
             rep.toBar = 3
         ElseIf ending > 24 Then
@@ -738,7 +739,7 @@ Module mod_main
 
     Function refineTab(ByVal tab As Tab) As Tab
         For i As Integer = 0 To UBound(tab.repetitions)
-            tab.repetitions(UBound(tab.repetitions)).toBar -= getRepetitionsInPart(tab.repetitions(UBound(tab.repetitions)).fromBar, tab.repetitions(UBound(tab.repetitions)).toBar, tab.Bars)
+            tab.repetitions(i).toBar -= getRepetitionsInPart(tab.repetitions(i).fromBar, tab.repetitions(i).toBar, tab.Bars)
         Next
 
         Return tab
@@ -832,7 +833,8 @@ Module mod_main
         Dim restBeats As Double
         restBeats = beats
         Dim nrOfBeats As Integer = mainTab.NrOfBeatsPerBar
-        Do
+        ' Stops when what is left is shorter than the shortest rest, as with 12 beats a bar.
+        Do While restBeats >= nrOfBeats / pauseTeiler(UBound(pauseTeiler))
             For i As Integer = 0 To UBound(pauseTeiler)
                 If nrOfBeats / pauseTeiler(i) <= restBeats Then
                     ReDim Preserve pauses(UBound(pauses) + 1)
@@ -847,6 +849,7 @@ Module mod_main
                 End If
             Next
         Loop
+        Return pauses
     End Function
 
     Sub paintPauses(ByVal e As System.Drawing.Graphics, ByVal pauses() As Double, ByVal emptyBeats As Integer, ByVal actX As Integer, ByVal notewidth As Integer, ByVal acty As Integer, ByVal linedis As Integer)
@@ -915,7 +918,8 @@ Module mod_main
 
     ''' <summary>
     ''' The dot goes one notewidth right of actX at each hit drum's height. The offsets from acty,
-    ''' in linedis, match getLowPoint and getHighPoint except CowBell, which sits at 0 here.
+    ''' in linedis, match getLowPoint and getHighPoint except CowBell, which sits at 0 here. The
+    ''' second floor tom sits with the floor tom.
     ''' </summary>
     Sub doDot(ByVal e As System.Drawing.Graphics, ByVal beat As Beat, ByVal actX As Integer, ByVal notewidth As Integer, ByVal acty As Integer, ByVal linedis As Integer, ByVal dotsize As Integer)
 
@@ -930,7 +934,7 @@ Module mod_main
                 Select Case beat.Notes(i).Drum
                     Case Drum.Bass
                         yposition = 3 * linedis
-                    Case Drum.FloorTom
+                    Case Drum.FloorTom, Drum.sndFloorTom
                         yposition = 2.5 * linedis
                     Case Drum.MediumTom
                         yposition = 1.5 * linedis
@@ -946,7 +950,7 @@ Module mod_main
                         yposition = -1 * linedis
                     Case Drum.Snare
                         yposition = 1 * linedis
-                    Case Drum.CowBell
+                    Case Drum.CowBell, Drum.Tambourine
                         yposition = 0 * linedis
                 End Select
 
@@ -991,14 +995,15 @@ Module mod_main
     ''' Sets Value on each hit beat to the number of beats it lasts inside its group of four, with
     ''' groups starting at 4, 8 and 12. That is one plus the empty beats after it before the next
     ''' hit or the group end. Example: "x-x-" in beats 0 to 3 gives Value 2 to beats 0 and 2. A bar
-    ''' with no hit up to index NrOfBeatsPerBar is returned unchanged.
+    ''' with no hit up to index NrOfBeatsPerBar, or its own last beat in a narrower bar, is returned
+    ''' unchanged.
     ''' </summary>
     Function getValues(ByVal bar As Bar) As Bar
         Dim lastNotEmpty As Integer = -1
         Dim found As Object = False
         While Not found
             lastNotEmpty += 1
-            If lastNotEmpty > mainTab.NrOfBeatsPerBar Then
+            If lastNotEmpty > Math.Min(mainTab.NrOfBeatsPerBar, UBound(bar.Beats)) Then
                 Return bar
             End If
             If isNotEmpty(bar.Beats(lastNotEmpty)) Then
@@ -1048,7 +1053,7 @@ Module mod_main
     Function getPauses(ByVal bar As Bar) As Integer()
         Dim pausepos(-1) As Integer
         Dim empty As Boolean
-        For i As Integer = 0 To mainTab.NrOfBeatsPerBar - 2 Step 4
+        For i As Integer = 0 To Math.Min(mainTab.NrOfBeatsPerBar, UBound(bar.Beats)) - 2 Step 4
             empty = True
             For t As Integer = 0 To 3
                 If isNotEmpty(bar.Beats(i + t)) Then
@@ -1091,7 +1096,6 @@ Module mod_main
     ''' <summary>
     ''' Returns the largest y, meaning lowest on the page, of the hit drums, in linedis units below
     ''' acty; it is -100 when none is hit. Example: snare and bass with linedis 10 give 30.
-    ''' sndFloorTom has no case, so it does not move the result.
     ''' </summary>
     Function getLowPoint(ByVal beat As Beat, ByVal linedis As Integer) As Double
         Dim cowbellPlus As Double = 0
@@ -1105,7 +1109,7 @@ Module mod_main
                         If yposition < 3 * linedis Then
                             yposition = 3 * linedis
                         End If
-                    Case Drum.FloorTom
+                    Case Drum.FloorTom, Drum.sndFloorTom
                         If yposition < 2.5 * linedis Then
                             yposition = 2.5 * linedis
                         End If
@@ -1172,7 +1176,7 @@ Module mod_main
                         If yposition > 3 * linedis Then
                             yposition = 3 * linedis
                         End If
-                    Case Drum.FloorTom
+                    Case Drum.FloorTom, Drum.sndFloorTom
                         If yposition > 2.5 * linedis Then
                             yposition = 2.5 * linedis
                         End If

@@ -31,12 +31,7 @@ Public Class frm_main
         Dim update_array() As String
         Dim notes, notes_app() As String
 
-        Try
-            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.UTF8)
-        Catch ex As Exception
-            'error reading file -> close program
-            End
-        End Try
+        update_content = readUpdate()
 
         update_array = Split(update_content, vbNewLine)
 
@@ -148,76 +143,76 @@ Public Class frm_main
                         Case "downloadfile"
                             'format: $command, $webfile, $folder
                             Dim webfile As String = commands_param(1)
-                            Dim dirfile As String = inFolder(commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dirfile As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             Dim filename As String = Split(dirfile, "\")(UBound(Split(dirfile, "\")))
                             status("Downloading file: " & filename, l2)
                             My.Computer.Network.DownloadFile(webfile, dirfile, "", "", False, 1000, True)
 
                         Case "deletefile"
                             'format: $command, $file
-                            Dim dirfile As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dirfile As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             status("Removing file: " & dirfile, l2)
                             FileIO.FileSystem.DeleteFile(dirfile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
                         Case "renamefile"
                             'format: $command, $file1, $file2
-                            Dim file1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim file2 As String = commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1))
-                            inFolder(file1 & "\..\" & file2, update_array(UBound(update_array) - 1)) 'the new name stays beside file1
+                            inFolder(commands_param(1) & "\..\" & commands_param(2), update_array(UBound(update_array) - 1)) 'the new name stays beside file1
                             status("File renamed: " & file1 & " to " & file2, l2)
                             My.Computer.FileSystem.RenameFile(file1, file2)
 
                         Case "copyfile"
                             'format: $command, $file1, $file2
-                            Dim file1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
-                            Dim file2 As String = inFolder(commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
+                            Dim file2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             status("Copying file: " & file1 & " to " & file2, l2)
                             My.Computer.FileSystem.CopyFile(file1, file2, True)
 
                         Case "deletedir"
                             'format: $command, $file
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             status("Removing directory: " & dir1, l2)
                             My.Computer.FileSystem.DeleteDirectory(dir1, FileIO.DeleteDirectoryOption.DeleteAllContents)
 
                         Case "renamedir"
                             'format: $command, $dir1, $dir2
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim dir2 As String = commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1))
-                            inFolder(dir1 & "\..\" & dir2, update_array(UBound(update_array) - 1)) 'the new name stays beside dir1
+                            inFolder(commands_param(1) & "\..\" & commands_param(2), update_array(UBound(update_array) - 1)) 'the new name stays beside dir1
                             status("Directory renamed: " & dir1 & " to " & dir2, l2)
                             My.Computer.FileSystem.RenameDirectory(dir1, dir2)
 
                         Case "copydir"
                             'format: $command, $dir1, $dir2
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
-                            Dim dir2 As String = inFolder(commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
+                            Dim dir2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             status("Copying directory: " & dir1 & " to " & dir2, l2)
                             My.Computer.FileSystem.CopyDirectory(dir1, dir2)
 
                         Case "createdir"
                             'format: $command, $dir1
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             status("Directory created: " & dir1, l2)
                             My.Computer.FileSystem.CreateDirectory(dir1)
 
                         Case "movefile"
                             'format: $command, $file1, $file2
-                            Dim file1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
-                            Dim file2 As String = inFolder(commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
+                            Dim file2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             status("Moving file: " & file1 & " to " & file2, l2)
                             My.Computer.FileSystem.MoveFile(file1, file2)
 
                         Case "movedir"
                             'format: $command, $dir1, $dir2
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
-                            Dim dir2 As String = inFolder(commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
+                            Dim dir2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             status("Moving directory: " & dir1 & " to " & dir2, l2)
                             My.Computer.FileSystem.MoveDirectory(dir1, dir2)
 
                         Case "run"
                             'format: $command, $file
-                            Dim dir1 As String = inFolder(commands_param(1).Replace("apppath", update_array(UBound(update_array) - 1)), update_array(UBound(update_array) - 1))
+                            Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Process.Start(dir1)
 
                         Case Else
@@ -271,13 +266,7 @@ Public Class frm_main
     Private Sub frm_main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'vycentrovani okna
-        Dim update_content As String = ""
-        Try
-            update_content = My.Computer.FileSystem.ReadAllText(apppath & "\update.txt", System.Text.Encoding.UTF8)
-        Catch ex As Exception
-            'error reading file -> close program
-            End
-        End Try
+        Dim update_content As String = readUpdate()
         Dim update_array() As String = Split(update_content, vbNewLine)
 
         If UBound(update_array) < 3 Then  'UBound(update_array)<3 ... normalne to je ubound<2, ale to bychom vzdycky vytvareli prazdny retezec v arrayi, coz je plahe

@@ -20,15 +20,8 @@ Module mod_update
         Dim strSplitLine() As String = Split(strCode, vbNewLine)
         For i = 0 To UBound(strSplitLine)
             Dim tmp() As String = Split(strSplitLine(i), " ")
-            Dim tmpVer() As String = Split(tmp(0), ".")
-            'A blank line or an error page holds no version
-            If Not IsNumeric(tmpVer(0)) Then Continue For
             'If it is a newer version
-            If CDbl(tmpVer(0)) > My.Application.Info.Version.Major Then
-                Return True
-            ElseIf CDbl(tmpVer(0)) = My.Application.Info.Version.Major AndAlso CDbl(tmpVer(1)) > My.Application.Info.Version.Minor Then
-                Return True
-            ElseIf CDbl(tmpVer(0)) = My.Application.Info.Version.Major AndAlso CDbl(tmpVer(1)) = My.Application.Info.Version.Minor AndAlso CDbl(tmpVer(2)) > My.Application.Info.Version.Build Then
+            If newerVersion(tmp(0)) Then
                 Return True
             End If
         Next
@@ -69,7 +62,7 @@ Module mod_update
     End Sub
     Function newerVersion(ByVal version As String) As Boolean
         Dim tmpVer() As String = Split(version, ".")
-        'A blank line holds no version
+        'A blank line or an error page holds no version
         If Not IsNumeric(tmpVer(0)) Then Return False
         'If it is a newer version
         If CDbl(tmpVer(0)) > My.Application.Info.Version.Major Then

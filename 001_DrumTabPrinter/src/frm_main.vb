@@ -99,7 +99,7 @@ Partial Public Class frm_main
     ''' </summary>
     Private Sub pdoc_main_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim g As Graphics = e.Graphics
-        Dim linedis As Integer = p(2)
+        Dim linedis As Integer = mmToPrinter(2)
         Dim lineHeight As Integer = 12 * linedis
         Dim left As Integer = e.MarginBounds.Left
         Dim middle As Integer = left + e.MarginBounds.Width \ 2

@@ -180,8 +180,6 @@ Module mod_main
         pauseTeiler(6) = 8
         pauseTeiler(7) = 16
 
-        frm_main.Text = "Drum Tab Printer " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
-
         updateUrl = getIniValue(inidata, "update", "url")?.ToLower.Trim
         ' AndAlso skips the update check when no network is available.
         If updateUrl IsNot Nothing And My.Computer.Network.IsAvailable AndAlso updatesAvaible(updateUrl) Then
@@ -339,7 +337,6 @@ Module mod_main
         Dim times As Integer = 1
         Dim fromBar As Integer = 0
         Dim actBar As Integer = 0
-        Dim journey As Boolean = True
 
         Dim tab As New Tab
 
@@ -372,10 +369,9 @@ Module mod_main
                         Dim allRep As Integer = UBound(tab.repetitions) + 1
                         ReDim Preserve tab.repetitions(UBound(tab.repetitions) + UBound(newRepetitions) + 1)
                         For u = allRep To UBound(tab.repetitions)
-                            Dim ZŠhlu As Integer = actBar
                             tab.repetitions(u) = newRepetitions(u - allRep)
-                            tab.repetitions(u).fromBar += ZŠhlu
-                            tab.repetitions(u).toBar += ZŠhlu
+                            tab.repetitions(u).fromBar += actBar
+                            tab.repetitions(u).toBar += actBar
                             tab.repetitions(u).toBar -= 1
                         Next
 
@@ -386,9 +382,8 @@ Module mod_main
                         ' A line needs at least a name, one bar and the field after the last "|";
                         ' a line with a single "|" is ignored.
                         If UBound(allTheBeats) > 1 Then
-                            Dim drum As Drum = Nothing
                             ' Names not in drumLetters fall back to Cymbal.
-                            drum = getDrum(allTheBeats(0))
+                            Dim drum As Drum = getDrum(allTheBeats(0))
                             If barsFinished = True Then
                                 barsFinished = False
                                 nrOfBars = UBound(allTheBeats) - 1
@@ -405,17 +400,13 @@ Module mod_main
                                     emptyBars(p) = New Bar(nrOfBeats)
                                 Next
 
-                                If journey Then
-                                    journey = False
-                                End If
-
                                 ' fromBar and actBar are 1-based: the first bar of this block and
                                 ' the last bar counted so far.
                                 fromBar = actBar + 1
                                 actBar = actBar + nrOfBars
                             End If
 
-                            'bei unterschiedlich vielen spalten in einer reihe die anzahl der spalten erhšhen
+                            'bei unterschiedlich vielen spalten in einer reihe die anzahl der spalten erhöhen
                             If UBound(allTheBeats) - 1 > nrOfBars Then
                                 ReDim Preserve emptyBars(UBound(allTheBeats) - 1)
                                 For p As Integer = (nrOfBars + 1) To UBound(allTheBeats) - 1
@@ -593,14 +584,14 @@ Module mod_main
     ''' taken as a repeat span.
     ''' </summary>
     Function isRepPart(ByVal text As String) As Boolean
-        Dim t As Integer = 0
-        Dim s() As Char = text.ToCharArray
-        For i As Integer = 0 To UBound(s)
-            If CStr(s(i)) = "-" Or CStr(s(i)) = "x" Then
-                t += 1
+        Dim marks As Integer = 0
+        Dim chars() As Char = text.ToCharArray
+        For i As Integer = 0 To UBound(chars)
+            If chars(i) = "-" Or chars(i) = "x" Then
+                marks += 1
             End If
         Next
-        If t > 12 Then
+        If marks > 12 Then
             Return True
         Else
             Return False
@@ -683,8 +674,6 @@ Module mod_main
     End Function
 
     Function isRepetationBegin(ByVal index As Integer, ByVal tab As Tab) As Boolean
-        Dim bars() As Bar = tab.Bars
-
         For i As Integer = 0 To UBound(tab.repetitions)
             If tab.repetitions(i).fromBar = index Then
                 Return True
@@ -695,8 +684,6 @@ Module mod_main
     End Function
 
     Function isRepetationEnd(ByVal index As Integer, ByVal tab As Tab) As Boolean
-        Dim bars() As Bar = tab.Bars
-
         For i As Integer = 0 To UBound(tab.repetitions)
             If tab.repetitions(i).toBar = index Then
                 Return True
@@ -711,8 +698,6 @@ Module mod_main
     ''' for the Integer result.
     ''' </summary>
     Function returnRepetitionNumber(ByVal index As Integer, ByVal tab As Tab) As Integer
-        Dim bars() As Bar = tab.Bars
-
         For i As Integer = 0 To UBound(tab.repetitions)
             If tab.repetitions(i).toBar = index Then
                 Return tab.repetitions(i).times
@@ -727,7 +712,7 @@ Module mod_main
     ''' values are never returned.
     ''' </summary>
     Function getHighestInRange(ByVal begin As Integer, ByVal ende As Integer, ByVal bar As Bar, ByVal linedis As Integer) As Integer
-        Dim highest As Object = 0
+        Dim highest As Double = 0
         For u As Integer = begin To ende
             If getHighPoint(bar.Beats(u), linedis) < highest Then
                 highest = getHighPoint(bar.Beats(u), linedis)
@@ -809,7 +794,7 @@ Module mod_main
     ''' Halves length until it is no more than beats. Example: length 16 and beats 5 give 8, then 4.
     ''' </summary>
     Function getBiggest(ByVal beats As Integer, ByVal length As Integer) As Integer
-        Dim beat As Object = length
+        Dim beat As Double = length
         While beat > beats
             beat = beat / 2
         End While
@@ -929,7 +914,7 @@ Module mod_main
 
         For i As Integer = 0 To UBound(beat.Notes)
 
-            If Not (CStr(beat.Notes(i).Type) = "-") And Not (CStr(beat.Notes(i).Type) = "—") Then
+            If Not (beat.Notes(i).Type = "-") And Not (beat.Notes(i).Type = "—") Then
 
                 Select Case beat.Notes(i).Drum
                     Case Drum.Bass
@@ -1000,7 +985,7 @@ Module mod_main
     ''' </summary>
     Function getValues(ByVal bar As Bar) As Bar
         Dim lastNotEmpty As Integer = -1
-        Dim found As Object = False
+        Dim found As Boolean = False
         While Not found
             lastNotEmpty += 1
             If lastNotEmpty > Math.Min(mainTab.NrOfBeatsPerBar, UBound(bar.Beats)) Then
@@ -1076,7 +1061,7 @@ Module mod_main
     ''' </summary>
     Function isNotEmpty(ByVal beat As Beat) As Boolean
         For i As Integer = 0 To UBound(beat.Notes)
-            If Not (CStr(beat.Notes(i).Type) = "-") And Not (CStr(beat.Notes(i).Type) = "—") Then
+            If Not (beat.Notes(i).Type = "-") And Not (beat.Notes(i).Type = "—") Then
                 Return True
             End If
         Next
@@ -1102,7 +1087,7 @@ Module mod_main
         Dim yposition As Double = -100
         For i As Integer = 0 To UBound(beat.Notes)
 
-            If Not (CStr(beat.Notes(i).Type) = "-") And Not (CStr(beat.Notes(i).Type) = "—") Then
+            If Not (beat.Notes(i).Type = "-") And Not (beat.Notes(i).Type = "—") Then
 
                 Select Case beat.Notes(i).Drum
                     Case Drum.Bass
@@ -1169,7 +1154,7 @@ Module mod_main
         Dim cowbellPlus As Integer = 0
         For i As Integer = 0 To UBound(beat.Notes)
 
-            If Not (CStr(beat.Notes(i).Type) = "-") And Not (CStr(beat.Notes(i).Type) = "—") Then
+            If Not (beat.Notes(i).Type = "-") And Not (beat.Notes(i).Type = "—") Then
 
                 Select Case beat.Notes(i).Drum
                     Case Drum.Bass
@@ -1395,11 +1380,11 @@ Module mod_main
     End Enum
 
     ''' <summary>
-    ''' Scales by 4, so p(5) = 20. The input is a whole number, so the rounding changes nothing.
+    ''' Scales by 4, so mmToPrinter(5) = 20.
     ''' </summary>
-    Function p(ByVal ValueIn_mm As Integer) As Integer
+    Function mmToPrinter(ByVal ValueIn_mm As Integer) As Integer
         Dim FaktorZumPrinter As Integer = 4
-        p = CInt(Math.Round(CDec(ValueIn_mm * FaktorZumPrinter), 0))
+        mmToPrinter = ValueIn_mm * FaktorZumPrinter
     End Function
 
 End Module

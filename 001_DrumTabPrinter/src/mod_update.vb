@@ -12,7 +12,7 @@ Module mod_update
             Application.DoEvents()
         End While
         'get InnerHTML
-        strCode = frm_main.wb_update.Document.Body.Document.Body.InnerHtml.ToString()
+        strCode = frm_main.wb_update.Document.Body.InnerHtml
         'delete head and tail
         strCode = Mid(strCode, 6, strCode.Length - 11)
         updateList = strCode

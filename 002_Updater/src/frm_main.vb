@@ -120,7 +120,7 @@ Public Class frm_main
             current_text += "Todo loaded: " + n + vbNewLine
 
             'zpracovani todolistu - 1. smazat vsechno mimo command
-            Dim commands_temp As String = wb_main.Document.Body.Document.Body.InnerHtml.ToString()
+            Dim commands_temp As String = wb_main.Document.Body.InnerHtml
             'preformatovaní commands
             commands_temp = Mid(commands_temp, 6, commands_temp.Length - 11)
             current_text += commands_temp + vbNewLine + vbNewLine

@@ -91,7 +91,7 @@ Public Class PrintTests
 
         Assert.Same(printer, form.pdoc_main.PrintController)
         Assert.Equal(0, printFrom)
-        Assert.Equal(1, printSite)
+        Assert.Equal(1, printPageNr)
         ' The pages of the tab the click prepared, rendered again as Print in the preview does.
         Dim pages() As Bitmap = RenderPages(form)
         Assert.Equal(2, pages.Length)

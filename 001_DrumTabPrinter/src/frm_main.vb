@@ -94,8 +94,8 @@ Partial Public Class frm_main
 
     ''' <summary>
     ''' Draws one page of mainTab from bar printFrom on: the head on the first page, then lines of
-    ''' four bars while they fit, then the page number. After the last page printFrom and printSite
-    ''' are back at 0 and 1.
+    ''' four bars while they fit, then the page number. After the last page printFrom and
+    ''' printPageNr are back at 0 and 1.
     ''' </summary>
     Private Sub pdoc_main_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim g As Graphics = e.Graphics
@@ -108,7 +108,7 @@ Partial Public Class frm_main
         Dim barWidth As Integer = (e.MarginBounds.Right - lineStart) \ 4
         Dim notewidth As Integer = barWidth \ (mainTab.NrOfBeatsPerBar + 2)
 
-        If printSite = 1 Then
+        If printPageNr = 1 Then
             drawText(g, mainTab.Song, lbl_title.Font, middle, acty, 0.5)
             acty += lbl_title.Font.GetHeight(g)
             drawText(g, mainTab.Artist, lbl_artist.Font, middle, acty, 0.5)
@@ -151,12 +151,12 @@ Partial Public Class frm_main
             If acty + lineHeight > e.MarginBounds.Bottom - 2 * linedis Then Exit Do
         Loop
 
-        drawText(g, CStr(printSite), lbl_font.Font, middle, e.MarginBounds.Bottom - 2 * linedis, 0.5)
-        printSite += 1
+        drawText(g, CStr(printPageNr), lbl_font.Font, middle, e.MarginBounds.Bottom - 2 * linedis, 0.5)
+        printPageNr += 1
         e.HasMorePages = printFrom <= UBound(mainTab.Bars)
         If Not e.HasMorePages Then
             printFrom = 0
-            printSite = 1
+            printPageNr = 1
         End If
     End Sub
 

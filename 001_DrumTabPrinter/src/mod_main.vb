@@ -734,7 +734,7 @@ Module mod_main
 
 #Region "print tab"
 
-    Public printSite As Integer = 1
+    Public printPageNr As Integer = 1
     Public printFrom As Integer = 0
 
     ''' <summary>
@@ -745,7 +745,7 @@ Module mod_main
         ' Four beats of the tab make a quarter, so 16 beats a bar give 4/4.
         mainTab.Time = New Time(tab.NrOfBeatsPerBar \ 4, 4)
         printFrom = 0
-        printSite = 1
+        printPageNr = 1
     End Sub
 
     ''' <summary>
@@ -995,22 +995,22 @@ Module mod_main
                 found = True
             End If
         End While
-        Dim emptykind As Integer = 0
+        Dim emptyCount As Integer = 0
         For i As Integer = (lastNotEmpty + 1) To UBound(bar.Beats)
             If i = 4 Or i = 8 Or i = 12 Then
                 If lastNotEmpty <> -1 Then
-                    bar.Beats(lastNotEmpty).Value = emptykind + 1
+                    bar.Beats(lastNotEmpty).Value = emptyCount + 1
                 End If
-                emptykind = 0
+                emptyCount = 0
                 lastNotEmpty = -1
             Else
                 If Not lastNotEmpty = -1 Then
                     If isNotEmpty(bar.Beats(i)) Then
-                        bar.Beats(lastNotEmpty).Value = emptykind + 1
-                        emptykind = 0
+                        bar.Beats(lastNotEmpty).Value = emptyCount + 1
+                        emptyCount = 0
                         lastNotEmpty = i
                     Else
-                        emptykind += 1
+                        emptyCount += 1
                     End If
                 End If
             End If
@@ -1022,10 +1022,10 @@ Module mod_main
         Next
 
         If lastNotEmpty <> -1 Then
-            ' The last hit gets emptykind without the extra one. In a bar built by New Bar(16) the
+            ' The last hit gets emptyCount without the extra one. In a bar built by New Bar(16) the
             ' spare empty beat at index 16 counts as one more empty beat, so "x---" in beats 12 to
             ' 15 still ends with Value 4.
-            bar.Beats(lastNotEmpty).Value = emptykind
+            bar.Beats(lastNotEmpty).Value = emptyCount
         End If
 
         Return bar

@@ -4,16 +4,16 @@ Public Class frm_main
         If updateCompleted = False Then 'if update not completed, user cannot close updater
             e.Cancel = True
         Else
-            Dim temp_t As String
+            Dim option_text As String
             If cb_close.Checked Then
-                temp_t = "true"
+                option_text = "true"
             Else
-                temp_t = "false"
+                option_text = "false"
             End If
 
             'ukladani optionu
-            Dim temp As String = My.Application.Info.DirectoryPath & "\UpdateNotes\options.txt"
-            My.Computer.FileSystem.WriteAllText(temp, temp_t, False, System.Text.Encoding.ASCII)
+            Dim options_file As String = My.Application.Info.DirectoryPath & "\UpdateNotes\options.txt"
+            My.Computer.FileSystem.WriteAllText(options_file, option_text, False, System.Text.Encoding.ASCII)
 
         End If
     End Sub
@@ -43,24 +43,24 @@ Public Class frm_main
         End If
 
         'zjistim si poslední verzi apky
-        Dim s As String = Split(update_array(UBound(update_array) - 3), " ")(0)
+        Dim last_version As String = Split(update_array(UBound(update_array) - 3), " ")(0)
 
 
         'zapisu si datum ted
         Dim current_text As String = Date.Now().ToString()
 
         'nacteni info pro spusteni apka:
-        Dim fo As String = IO.Path.Combine(update_array(UBound(update_array) - 1).Trim(), update_array(UBound(update_array)).Trim())
+        Dim app_file As String = IO.Path.Combine(update_array(UBound(update_array) - 1).Trim(), update_array(UBound(update_array)).Trim())
 
         'pokud neexistuje slozka updatenotes, udelam ji
         My.Computer.FileSystem.CreateDirectory(My.Application.Info.DirectoryPath & "\UpdateNotes")
 
         'pokud neexistuje file options.txt, udelam ho
-        Dim h As String = My.Application.Info.DirectoryPath & "\UpdateNotes\options.txt"
-        If Not My.Computer.FileSystem.FileExists(h) Then My.Computer.FileSystem.WriteAllText(h, "false", False, System.Text.Encoding.ASCII)
+        Dim options_file As String = My.Application.Info.DirectoryPath & "\UpdateNotes\options.txt"
+        If Not My.Computer.FileSystem.FileExists(options_file) Then My.Computer.FileSystem.WriteAllText(options_file, "false", False, System.Text.Encoding.ASCII)
 
         'nahrani optionu
-        Dim options As String = My.Computer.FileSystem.ReadAllText(h, System.Text.Encoding.ASCII)
+        Dim options As String = My.Computer.FileSystem.ReadAllText(options_file, System.Text.Encoding.ASCII)
 
         'nastaveni optionu
         If options = "true" Then cb_close.Checked = True Else cb_close.Checked = False
@@ -77,14 +77,14 @@ Public Class frm_main
                 'second  = link
                 'third = file
 
-                Dim nota As String = notes_app(2)
+                Dim notes_url As String = notes_app(2)
                 Dim ver As String = notes_app(0) ' - this is version number of update file
-                Dim nota_t As String = My.Application.Info.DirectoryPath & "\UpdateNotes\notes_" & ver.Replace(".", "-") & ".txt"
+                Dim notes_file As String = My.Application.Info.DirectoryPath & "\UpdateNotes\notes_" & ver.Replace(".", "-") & ".txt"
 
                 'jestli neexistuje, tak z netu
-                If Not My.Computer.FileSystem.FileExists(nota_t) Then My.Computer.Network.DownloadFile(nota, nota_t)
+                If Not My.Computer.FileSystem.FileExists(notes_file) Then My.Computer.Network.DownloadFile(notes_url, notes_file)
 
-                notes = My.Computer.FileSystem.ReadAllText(nota_t, System.Text.Encoding.ASCII)
+                notes = My.Computer.FileSystem.ReadAllText(notes_file, System.Text.Encoding.ASCII)
 
                 If rtp_notes.Text <> "" Then rtp_notes.AppendText(vbNewLine + vbNewLine)
 
@@ -104,20 +104,20 @@ Public Class frm_main
         For i = 0 To UBound(update_array) - 3
             'update_array(i) = verze, soubor ke stazeni
 
-            Dim s2 As String = Split(update_array(i), " ")(0).Trim() 'new version
+            Dim new_version As String = Split(update_array(i), " ")(0).Trim() 'new version
 
-            Me.Text = "Updating to version " + s2 & " ...  (actual version: " + s + ")"
-            current_text += vbNewLine + "Updating to version " + s2 + " ...  (actual version: " + s + ")" + vbNewLine
+            Me.Text = "Updating to version " + new_version & " ...  (actual version: " + last_version + ")"
+            current_text += vbNewLine + "Updating to version " + new_version + " ...  (actual version: " + last_version + ")" + vbNewLine
 
-            Dim n As String = Split(update_array(i), " ")(1) 'name of download file
+            Dim todo_url As String = Split(update_array(i), " ")(1) 'name of download file
 
             'download updatelist
-            wb_main.Navigate(n)
+            wb_main.Navigate(todo_url)
             While Not wb_main.ReadyState = WebBrowserReadyState.Complete
                 Application.DoEvents()
             End While
 
-            current_text += "Todo loaded: " + n + vbNewLine
+            current_text += "Todo loaded: " + todo_url + vbNewLine
 
             'zpracovani todolistu - 1. smazat vsechno mimo command
             Dim commands_temp As String = wb_main.Document.Body.InnerHtml
@@ -127,31 +127,31 @@ Public Class frm_main
 
             Dim commands_arr() As String = Split(commands_temp, vbNewLine)
 
-            Dim l2 As Integer
+            Dim percent As Integer
             'run commands
             For t = 0 To UBound(commands_arr)
 
-                l2 = CInt(((t + 1) / (UBound(commands_arr) + 1)) * 100) 'procenta - vypocet
+                percent = CInt(((t + 1) / (UBound(commands_arr) + 1)) * 100) 'procenta - vypocet
 
                 'zda je command valid
                 Dim commands_param() As String = Split(commands_arr(t), ",")
-                Dim commadn_n As String = commands_param(0).ToLower.Trim()
+                Dim command_name As String = commands_param(0).ToLower.Trim()
 
                 current_text += "Command: " + commands_arr(t) + " - "
                 Try
-                    Select Case commadn_n
+                    Select Case command_name
                         Case "downloadfile"
                             'format: $command, $webfile, $folder
                             Dim webfile As String = commands_param(1)
                             Dim dirfile As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
                             Dim filename As String = Split(dirfile, "\")(UBound(Split(dirfile, "\")))
-                            status("Downloading file: " & filename, l2)
+                            status("Downloading file: " & filename, percent)
                             My.Computer.Network.DownloadFile(webfile, dirfile, "", "", False, 1000, True)
 
                         Case "deletefile"
                             'format: $command, $file
                             Dim dirfile As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
-                            status("Removing file: " & dirfile, l2)
+                            status("Removing file: " & dirfile, percent)
                             FileIO.FileSystem.DeleteFile(dirfile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
 
                         Case "renamefile"
@@ -159,20 +159,20 @@ Public Class frm_main
                             Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim file2 As String = commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1))
                             inFolder(commands_param(1) & "\..\" & commands_param(2), update_array(UBound(update_array) - 1)) 'the new name stays beside file1
-                            status("File renamed: " & file1 & " to " & file2, l2)
+                            status("File renamed: " & file1 & " to " & file2, percent)
                             My.Computer.FileSystem.RenameFile(file1, file2)
 
                         Case "copyfile"
                             'format: $command, $file1, $file2
                             Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim file2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
-                            status("Copying file: " & file1 & " to " & file2, l2)
+                            status("Copying file: " & file1 & " to " & file2, percent)
                             My.Computer.FileSystem.CopyFile(file1, file2, True)
 
                         Case "deletedir"
                             'format: $command, $file
                             Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
-                            status("Removing directory: " & dir1, l2)
+                            status("Removing directory: " & dir1, percent)
                             My.Computer.FileSystem.DeleteDirectory(dir1, FileIO.DeleteDirectoryOption.DeleteAllContents)
 
                         Case "renamedir"
@@ -180,34 +180,34 @@ Public Class frm_main
                             Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim dir2 As String = commands_param(2).Replace("apppath", update_array(UBound(update_array) - 1))
                             inFolder(commands_param(1) & "\..\" & commands_param(2), update_array(UBound(update_array) - 1)) 'the new name stays beside dir1
-                            status("Directory renamed: " & dir1 & " to " & dir2, l2)
+                            status("Directory renamed: " & dir1 & " to " & dir2, percent)
                             My.Computer.FileSystem.RenameDirectory(dir1, dir2)
 
                         Case "copydir"
                             'format: $command, $dir1, $dir2
                             Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim dir2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
-                            status("Copying directory: " & dir1 & " to " & dir2, l2)
+                            status("Copying directory: " & dir1 & " to " & dir2, percent)
                             My.Computer.FileSystem.CopyDirectory(dir1, dir2)
 
                         Case "createdir"
                             'format: $command, $dir1
                             Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
-                            status("Directory created: " & dir1, l2)
+                            status("Directory created: " & dir1, percent)
                             My.Computer.FileSystem.CreateDirectory(dir1)
 
                         Case "movefile"
                             'format: $command, $file1, $file2
                             Dim file1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim file2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
-                            status("Moving file: " & file1 & " to " & file2, l2)
+                            status("Moving file: " & file1 & " to " & file2, percent)
                             My.Computer.FileSystem.MoveFile(file1, file2)
 
                         Case "movedir"
                             'format: $command, $dir1, $dir2
                             Dim dir1 As String = inFolder(commands_param(1), update_array(UBound(update_array) - 1))
                             Dim dir2 As String = inFolder(commands_param(2), update_array(UBound(update_array) - 1))
-                            status("Moving directory: " & dir1 & " to " & dir2, l2)
+                            status("Moving directory: " & dir1 & " to " & dir2, percent)
                             My.Computer.FileSystem.MoveDirectory(dir1, dir2)
 
                         Case "run"
@@ -216,7 +216,7 @@ Public Class frm_main
                             Process.Start(dir1)
 
                         Case Else
-                            status("Unknown command", l2)
+                            status("Unknown command", percent)
 
                     End Select
                     current_text += "OK" + vbNewLine
@@ -229,7 +229,7 @@ Public Class frm_main
 
         current_text += "Update completed."
 
-        Me.Text = "Update to version " + s + " completed."
+        Me.Text = "Update to version " + last_version + " completed."
         lbl_main.Text = "Update completed."
 
         'ulozeni update logu do adresare UpdateLogs
@@ -245,7 +245,7 @@ Public Class frm_main
         tim_close.Start()
 
         'spustim novou verzi aplikace
-        Process.Start(fo)
+        Process.Start(app_file)
 
         'purge updatefile
         If My.Computer.FileSystem.FileExists(apppath & "\update.txt") Then My.Computer.FileSystem.DeleteFile(apppath & "\update.txt")
@@ -273,18 +273,18 @@ Public Class frm_main
             End 'if update list is not valid, close the app
         End If
 
-        'first = x
-        'second = y
+        'first = top
+        'second = left
         'third = width
         'fourth = height
         Dim cp As String() = Split(update_array(UBound(update_array) - 2), " ")
-        Dim cpx = cp(0)
-        Dim cpy = cp(1)
-        Dim cpw = cp(2)
-        Dim cph = cp(3)
+        Dim cp_top = cp(0)
+        Dim cp_left = cp(1)
+        Dim cp_width = cp(2)
+        Dim cp_height = cp(3)
 
-        Me.Top = (cpx + (cph / 2)) - (Me.Height / 2)
-        Me.Left = (cpy + (cpw / 2)) - (Me.Width / 2)
+        Me.Top = (cp_top + (cp_height / 2)) - (Me.Height / 2)
+        Me.Left = (cp_left + (cp_width / 2)) - (Me.Width / 2)
 
     End Sub
 End Class
